@@ -422,7 +422,7 @@ Public Class FrmGet
         ' The text between the dalvabex tags in this reply is the delimiter that splits every list
         ' page into shops. If it comes back empty, each list page yields a single piece and the
         ' task stops.
-        response = ExSum.GetPageCode("http://www.vendor.example/vip/VipCode_GetTaobao.asp?softname=GetTaobao&Regcode=" & S_UserCode, "Default", 120000, False, "", 0, "", "", "", Nothing)
+        response = ExSum.GetPageCode(VipUrl & "/vip/VipCode_GetTaobao.asp?softname=GetTaobao&Regcode=" & S_UserCode, "Default", 120000, False, "", 0, "", "", "", Nothing)
         PageListStr = ExSum.GetContent(response, "<dalvabex>", "</dalvabex>", 0)
         If IfTrySoft = True Then AddItem1("状态", vbCrLf & "★★★ 采集分页字符串" & vbCrLf & PageListStr)
         PageUrl = XML_SoUrl
@@ -863,7 +863,7 @@ Public Class FrmGet
         Dim con As New OleDbConnection(strConTask)
         con.Open()
         Dim SQLstr As String
-        SQLstr = "Delete from [DataList] where AlibabaID=?"
+        SQLstr = "Delete from [DataList] where ShopUrl=?"
         Dim cmd As New OleDbCommand(SQLstr, con)
         cmd.Parameters.AddWithValue("?", If(Str, ""))
         cmd.ExecuteNonQuery()

@@ -93,6 +93,9 @@ Public Class FrmSetup
                 If Lv_List.Items(i).Tag = frm.TaskFilePath Then Lv_List.Items(i).ImageIndex = 0
             Next
         End If
+        'Mono 中 On Error Resume Next 会吞掉 ThreadAbortException，FrmGet 关闭时的 t.Abort() 停不下采集线程；
+        'SoTrue = False 使它至少在当前列表页采完后停止。
+        frm.SoTrue = False
         frm.Close()
         frm.Dispose()
         TabControl1.TabPages.Remove(Page)

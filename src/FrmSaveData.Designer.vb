@@ -45,7 +45,9 @@ Partial Class FrmSaveData
         Me.CLB_Columns.CheckOnClick = True
         Me.CLB_Columns.Dock = System.Windows.Forms.DockStyle.Fill
         Me.CLB_Columns.FormattingEnabled = True
+        Me.CLB_Columns.Location = New System.Drawing.Point(3, 17)
         Me.CLB_Columns.Name = "CLB_Columns"
+        Me.CLB_Columns.Size = New System.Drawing.Size(194, 280)
         Me.CLB_Columns.TabIndex = 0
         '
         'GroupBox2

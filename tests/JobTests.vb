@@ -29,6 +29,10 @@ Public Class JobTests
         Setup.Dispose()
         SoftRegTrue = False
         DalvaBexTrue = False
+        Try
+            Directory.Delete(Dir, True)
+        Catch ex As IOException
+        End Try
     End Sub
 
     Private ReadOnly Property Setup As FrmSetup

@@ -98,6 +98,8 @@ Public Class FrmGet
     Delegate Sub AddItemCallback(ByVal Str As String, ByVal Str2 As String)
     Private Sub AddItem1(ByVal Str As String, ByVal Str2 As String)
         On Error Resume Next
+        ' Once the tab is closed the form is disposed, and a worker still running has nowhere to report.
+        If IsDisposed Or Disposing Then Exit Sub
         If TextBox1.InvokeRequired Then
             Dim d As New AddItemCallback(AddressOf AddItem1)
             ' Invoke blocks the worker thread until the UI thread has finished this update. All
@@ -410,7 +412,7 @@ Public Class FrmGet
         End If
         ErrNum += 1
         If ErrNum > 10 Then
-            AddItem1("无法访问", "连续访问10页,获取不到内容而停止.请检查网络访问是否正常?")
+            AddItem1("中断", "连续访问10页,获取不到内容而停止.请检查网络访问是否正常?")
             TaskTimeTrue()
         End If
     End Sub
@@ -425,19 +427,19 @@ Public Class FrmGet
         response = ExSum.GetPageCode(VipUrl & "/vip/VipCode_GetTaobao.asp?softname=GetTaobao&Regcode=" & S_UserCode, "Default", 120000, False, "", 0, "", "", "", Nothing)
         PageListStr = ExSum.GetContent(response, "<dalvabex>", "</dalvabex>", 0)
         If IfTrySoft = True Then AddItem1("状态", vbCrLf & "★★★ 采集分页字符串" & vbCrLf & PageListStr)
-        PageUrl = XML_SoUrl
-        ' With no URL the worker ends without posting completion or interruption, so the timers
-        ' keep running.
-        If PageUrl = "" Then
-            Exit Sub
-        End If
-        ' Turns the escaped "&amp;" into "&".
-        PageUrl = Replace(PageUrl, "amp;", "")
-
         ' Resumes from the page, position and count saved in the task file.
         PageID = XML_PageNum
         InfoID = XML_InfoNum
         GetAllNum = XML_FinishNum
+
+        PageUrl = XML_SoUrl
+        ' With no URL the task is interrupted, which keeps the saved progress and stops the timers.
+        If PageUrl = "" Then
+            AddItem1("中断", Now & " 任务的搜索网址为空，无法采集。")
+            Exit Sub
+        End If
+        ' Turns the escaped "&amp;" into "&".
+        PageUrl = Replace(PageUrl, "amp;", "")
 
         SearchList(PageUrl)
 
@@ -470,6 +472,7 @@ Public Class FrmGet
             If IfTrySoft = True Then AddItem1("状态", vbCrLf & "★★★ 第2次采集列表页" & vbCrLf)
             response = ExSum.GetPageCode(SearchURL, "utf8", HttpTimeout, chkUseProxy, txtProxyAddress, txtProxyPort, txtUserName, txtPassword, txtDomain, aspcookies)
         End If
+        If response <> "" Then ErrNum = 0
         If IfTrySoft = True Then
             AddItem1("状态", vbCrLf & "开始显示.列表页源码" & vbCrLf & response & vbCrLf & "结束显示.列表页源码" & vbCrLf)
         Else
@@ -542,6 +545,7 @@ Public Class FrmGet
 
                 response2 = ExSum.GetPageCode(ShopUrl, "gb2312", HttpTimeout, chkUseProxy, txtProxyAddress, txtProxyPort, txtUserName, txtPassword, txtDomain, aspcookies)
                 OpenWeb()
+                If response2 <> "" Then ErrNum = 0
                 If IfTrySoft = True Then
                     Call AddItem1("状态", Now & " 网店：" & ShopUrl & vbCrLf & "源码：" & vbCrLf & vbCrLf & response2 & vbCrLf & vbCrLf)
                 End If
@@ -648,8 +652,8 @@ Public Class FrmGet
         ' Only registered use writes to the database. Otherwise rows appear in the grid but are
         ' never stored, so they are lost on reload.
         If SoftRegTrue = True And DalvaBexTrue = True Then
+            Dim con As New OleDbConnection(strConTask)
             Try
-                Dim con As New OleDbConnection(strConTask)
                 con.Open()
                 Dim SQLstr As String
                 ' OLE DB parameters are positional. The 19 placeholders must match the order of
@@ -666,6 +670,7 @@ Public Class FrmGet
                 con.Dispose()
                 Call AddItem1("状态", Now & " 保存到数据库 >> 成功!" & vbCrLf)
             Catch ex As Exception
+                con.Dispose()
                 Call AddItem1("出错", Now & " 保存到数据库 >> 失败！" & uid & " 出错原因：" & vbCrLf & vbCrLf & "－－－－－－－－－－－－－－" & vbCrLf & ex.Message & vbCrLf & "－－－－－－－－－－－－－－" & vbCrLf)
             End Try
         Else
@@ -849,10 +854,10 @@ Public Class FrmGet
         Dim i As Integer = DataGridView1.RowCount
         Dim I2 As Integer
         ' The loop runs backwards so that removing a row does not shift rows not yet visited.
-        For I2 = i To 0 Step -1
+        For I2 = i - 1 To 0 Step -1
             If DataGridView1.Rows(I2).Selected = True Then
                 ' The key is read before the row is removed.
-                Dim j As Object = DataGridView1.Rows(I2).Cells(2).Value
+                Dim j As Object = DataGridView1.Rows(I2).Cells("ShopUrl").Value
                 DataGridView1.Rows.RemoveAt(I2)
                 DelData(j)
             End If
@@ -894,7 +899,7 @@ Public Class FrmGet
     Private Sub ToolStripMenuItem2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItem2.Click
         On Error Resume Next
         If DataGridView1.SelectedRows.Count = 0 Then Exit Sub
-        Dim Url As String = DataGridView1.SelectedRows(0).Tag
+        Dim Url As String = DataGridView1.SelectedRows(0).Cells("ShopUrl").Value
         Process.Start(Url)
     End Sub
 

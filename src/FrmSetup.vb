@@ -75,6 +75,8 @@ Public Class FrmSetup
         Page.Controls.Add(frm)
         TabControl1.TabPages.Add(Page)
         TabControl1.SelectedTab = Page
+        'Mono 在建立窗口句柄的过程中就引发 Load；先建好句柄，Load 中启动的采集线程才能经 Invoke 回到界面线程。
+        Dim Hwnd As IntPtr = frm.Handle
         frm.Show()
     End Sub
 

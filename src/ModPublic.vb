@@ -69,7 +69,7 @@ Module ModPublic
             Dim xmlDoc As New XmlDocument
             xmlDoc.Load(fileName)
             Dim DbPath As String = xmlDoc.SelectSingleNode("Task/DbPath").InnerText
-            If File.Exists(DbPath) Then Exit Sub
+            If File.Exists(DbPath.Replace("\"c, Path.DirectorySeparatorChar)) Then Exit Sub
             Dim con As New OleDbConnection("Provider = Microsoft.Jet.OLEDB.4.0;Data Source =" & DbPath)
             con.Open()
             Dim cmd As New OleDbCommand(DataListSql, con)

@@ -170,6 +170,15 @@ Public Class JobTests
         Assert.Contains("获取下一层出错", frm.TextBox1.Text)
         Assert.Equal(0, Setup.Lv_List.Items(0).ImageIndex)
         Assert.Equal("0", Field("TaskState"))
+        '店铺页全部超时：连续 10 页取不到内容时中断，而不是报告完成
+        HttpTimeout = 0
+        NewTask("女装", 200)
+        frm = RunTask()
+        Dim Worker As Thread = GetType(FrmGet).GetField("t", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(frm)
+        WaitFor(Function() Not Worker.IsAlive)
+        Assert.Contains("连续访问10页,获取不到内容而停止", frm.TextBox1.Text)
+        Assert.DoesNotContain("任务采集完成", frm.TextBox1.Text)
+        Assert.Equal("0", Field("TaskState"))
     End Sub
 
     <Fact>
@@ -191,20 +200,26 @@ Public Class JobTests
     <Fact>
     Public Sub ViewingShowsTheStoredShopsAndDeletingRemovesTheChosenOnes()
         NewTask("女装", 3)
-        RunTask()
+        Dim Run As FrmGet = RunTask()
+        Run.DataGridView1.ClearSelection()
+        Run.DataGridView1.Rows(0).Selected = True
+        AnswerBox(DialogResult.OK)
+        Run.删除选定DToolStripMenuItem.PerformClick()
+        Assert.Equal(2, Rows(Run))
+        Assert.Equal(0, Stored("uid = '1001'"))
         Setup.Btn_View.PerformClick()
         Dim frm As FrmGet = Setup.TabControl1.SelectedTab.Controls(0)
-        Assert.Equal("共有数据 3 条", frm.TextBox1.Text)
+        Assert.Equal("共有数据 2 条", frm.TextBox1.Text)
         Assert.Equal("店铺名称", frm.DataGridView1.Columns(0).HeaderText)
         frm.DataGridView1.ClearSelection()
-        frm.DataGridView1.Rows(1).Selected = True
+        frm.DataGridView1.Rows(0).Selected = True
         frm.ToolStripMenuItem1.PerformClick()
         Assert.Contains(vbCrLf & "店铺名称:素雅女装小店" & vbCrLf & "店铺类型:淘宝", GetTaobao.My.MyProject.Forms.FrmView.TextBox1.Text)
         AnswerBox(DialogResult.OK)
         frm.删除选定DToolStripMenuItem.PerformClick()
         Assert.StartsWith("确定删除选中的记录？", BoxText)
-        Assert.Equal(2, Rows(frm))
-        Assert.Equal(2, Stored())
+        Assert.Equal(1, Rows(frm))
+        Assert.Equal(1, Stored())
         Assert.Equal(0, Stored("uid = '1002'"))
     End Sub
 

@@ -127,11 +127,10 @@ Public Class FrmGet
                     DataGridView1.Rows.Add(GetInfoNum, Arr(0), Arr(1), Arr(2), Arr(3), Arr(4), Arr(5), Arr(6), Arr(7), Arr(8), Arr(9), Arr(10), Arr(11), Arr(12), Arr(13), Arr(14), Arr(15), Arr(16), Arr(17), Arr(18), Arr(19))
                     ' Scrolls so the row just added is at the top of the view.
                     DataGridView1.FirstDisplayedScrollingRowIndex = GetInfoNum - 1
-                    Dim BFB As Integer
                     ' The percentage is rounded twice, once by Math.Round and again when stored in
                     ' an Integer. For example, 37 of 150 gives 24.67, which becomes 25. A target
                     ' of 0 gives Infinity, and the failed conversion leaves BFB at 0.
-                    BFB = Math.Round((GetAllNum / XML_AllNum) * 100, 2)
+                    Dim BFB As Integer = Math.Round((GetAllNum / XML_AllNum) * 100, 2)
                     If BFB > 100 Then BFB = 100
                     Dim i As Integer
                     For i = 0 To FrmSetup.Lv_List.Items.Count - 1
@@ -155,8 +154,7 @@ Public Class FrmGet
                             FrmSetup.Lv_List.Items(i).ImageIndex = 0
                         End If
                     Next
-                    Dim BFB As Integer
-                    BFB = Math.Round((GetAllNum / XML_AllNum) * 100, 2)
+                    Dim BFB As Integer = Math.Round((GetAllNum / XML_AllNum) * 100, 2)
                     If BFB > 100 Then BFB = 100
                     EditTaskXml(GetAllNum, BFB & "%", DoTimes, PageID, InfoID)
                     ' State 0 makes TimerState stop the timers and the worker on its next tick.
@@ -300,13 +298,11 @@ Public Class FrmGet
         On Error Resume Next
         Dim con As New OleDbConnection(strConTask)
         con.Open()
-        Dim SQLstr As String
-        SQLstr = "select ShopTitle,ShopType,ShopUrl,WangWang,mainAuction,provcity,totalsold,procnt,goodratePercent,Tel,OpenTime,shopRate1,shopRate2,shopRate3,userRateUrl,GetUrl,GetDateTime,TaskName,uid,Address from [DataList]"
+        Dim SQLstr As String = "select ShopTitle,ShopType,ShopUrl,WangWang,mainAuction,provcity,totalsold,procnt,goodratePercent,Tel,OpenTime,shopRate1,shopRate2,shopRate3,userRateUrl,GetUrl,GetDateTime,TaskName,uid,Address from [DataList]"
         Dim da As New OleDbDataAdapter(SQLstr, con)
         Dim ds As New DataSet
         da.Fill(ds, "DataList")
-        Dim dt As New DataTable
-        dt = ds.Tables("DataList")
+        Dim dt As DataTable = ds.Tables("DataList")
         DataGridView1.Columns.Clear()
         DataGridView1.DataSource = dt
         ' Reports the grid row count minus one as the record count.
@@ -362,8 +358,7 @@ Public Class FrmGet
             ' LossTime is stored as hh:mm:ss. For example, "01:02:03" gives h=1, m=2 and s=3.
             ' Without a colon the clock restarts at zero.
             If InStr(XML_LossTime, ":") > 0 Then
-                Dim Arr As String()
-                Arr = Split(XML_LossTime, ":")
+                Dim Arr As String() = Split(XML_LossTime, ":")
                 h = Arr(0)
                 m = Arr(1)
                 s = Arr(2)
@@ -407,7 +402,7 @@ Public Class FrmGet
         ' 10, it waits 10 seconds after each 50 pages.
         If JianGeTime > 0 And OpenWebNum >= GetNum Then
             AddItem1("状态", "打开网页达到 " & GetNum & " 个,暂停 " & JianGeTime & " 秒后继续采集")
-            Thread.Sleep(CInt(JianGeTime) * 1000)
+            Thread.Sleep(JianGeTime * 1000)
             OpenWebNum = 0
         End If
         ErrNum += 1
@@ -420,11 +415,10 @@ Public Class FrmGet
     Private Sub SearchStart()
         On Error Resume Next
         Dim ExSum As New SumGetCls
-        Dim response As String = ""
         ' The text between the dalvabex tags in this reply is the delimiter that splits every list
         ' page into shops. If it comes back empty, each list page yields a single piece and the
         ' task stops.
-        response = ExSum.GetPageCode(VipUrl & "/vip/VipCode_GetTaobao.asp?softname=GetTaobao&Regcode=" & S_UserCode, "Default", 120000, False, "", 0, "", "", "", Nothing)
+        Dim response As String = ExSum.GetPageCode(VipUrl & "/vip/VipCode_GetTaobao.asp?softname=GetTaobao&Regcode=" & S_UserCode, "Default", 120000, False, "", 0, "", "", "", Nothing)
         PageListStr = ExSum.GetContent(response, "<dalvabex>", "</dalvabex>", 0)
         If IfTrySoft = True Then AddItem1("状态", vbCrLf & "★★★ 采集分页字符串" & vbCrLf & PageListStr)
         ' Resumes from the page, position and count saved in the task file.
@@ -481,10 +475,9 @@ Public Class FrmGet
         ' Keeps only the shop array, the text between the shopItems and mainInfo markers.
         response = ExSum.GetContent(response, "shopItems"":[", "mainInfo"":", 0)
         Dim FenListID As Integer = 0
-        Dim Arr As String()
         ' Arr(0) is the text before the first shop, so shops sit at indexes 1 to UBound. With 20
         ' shops on a page, UBound is 20.
-        Arr = Split(response, PageListStr)
+        Dim Arr As String() = Split(response, PageListStr)
         ' UBound 0 means the delimiter never occurred in the page, so there is nothing to collect.
         ' Posting 中断 resets the task state to 0 and ends the worker.
         If UBound(Arr) = 0 Then
@@ -541,9 +534,7 @@ Public Class FrmGet
             ' shops only, and repeats go to the error pane.
             If SelectData(uid) = True Then
                 GetAllNum += 1
-                Dim response2 As String = ""
-
-                response2 = ExSum.GetPageCode(ShopUrl, "gb2312", HttpTimeout, chkUseProxy, txtProxyAddress, txtProxyPort, txtUserName, txtPassword, txtDomain, aspcookies)
+                Dim response2 As String = ExSum.GetPageCode(ShopUrl, "gb2312", HttpTimeout, chkUseProxy, txtProxyAddress, txtProxyPort, txtUserName, txtPassword, txtDomain, aspcookies)
                 OpenWeb()
                 If response2 <> "" Then ErrNum = 0
                 If IfTrySoft = True Then
@@ -557,21 +548,18 @@ Public Class FrmGet
                 End If
 
 
-                Dim shopRate1 As String
                 ' Two page layouts are tried. The capture is then narrowed to its title attribute,
                 ' which holds the score.
-                shopRate1 = ExSum.GetContent(response2, "描述相符：", "</em>", 0)
+                Dim shopRate1 As String = ExSum.GetContent(response2, "描述相符：", "</em>", 0)
                 If shopRate1 = "" Then shopRate1 = ExSum.GetContent(response2, "描述相符<em class=", "</li>", 0)
                 shopRate1 = ExSum.GetContent(shopRate1, "title=""", """", 0)
 
-                Dim shopRate2 As String
-                shopRate2 = ExSum.GetContent(response2, "服务态度：", "</em>", 0)
+                Dim shopRate2 As String = ExSum.GetContent(response2, "服务态度：", "</em>", 0)
                 If shopRate2 = "" Then shopRate2 = ExSum.GetContent(response2, "服务态度<em class=", "</li>", 0)
                 shopRate2 = ExSum.GetContent(shopRate2, "title=""", """", 0)
 
-                Dim shopRate3 As String
                 ' The first layout labels this score 发货速度, and the second labels it 物流服务.
-                shopRate3 = ExSum.GetContent(response2, "发货速度：", "</em>", 0)
+                Dim shopRate3 As String = ExSum.GetContent(response2, "发货速度：", "</em>", 0)
                 If shopRate3 = "" Then shopRate3 = ExSum.GetContent(response2, "物流服务<em class=", "</li>", 0)
                 shopRate3 = ExSum.GetContent(shopRate3, "title=""", """", 0)
 
@@ -629,23 +617,11 @@ Public Class FrmGet
         Dim cmd As New OleDbCommand(SQLstr, con)
         cmd.Parameters.AddWithValue("?", If(uid, ""))
         Dim obj As Object = cmd.ExecuteScalar()
-        Dim Str As Integer = 0
-        ' ExecuteScalar returns Nothing when no row matches. Any row, even one whose first column
-        ' is null, counts as existing.
-        If obj Is Nothing Then
-            Str = 0
-        Else
-            Str = 1
-        End If
         con.Close()
         con.Dispose()
-        Dim ResultInt As Boolean
-        If Str = 0 Then
-            ResultInt = True
-        Else
-            ResultInt = False
-        End If
-        Return ResultInt
+        ' ExecuteScalar returns Nothing when no row matches. Any row, even one whose first column
+        ' is null, counts as existing.
+        Return obj Is Nothing
     End Function
 
     Private Sub SaveToData(ByVal ShopTitle As String, ByVal ShopType As String, ByVal ShopUrl As String, ByVal WangWang As String, ByVal mainAuction As String, ByVal provcity As String, ByVal totalsold As String, ByVal procnt As String, ByVal goodratePercent As String, ByVal Tel As String, ByVal OpenTime As String, ByVal shopRate1 As String, ByVal shopRate2 As String, ByVal shopRate3 As String, ByVal userRateUrl As String, ByVal GetUrl As String, ByVal GetDateTime As String, ByVal TaskName As String, ByVal uid As String, ByVal Address As String)
@@ -655,17 +631,15 @@ Public Class FrmGet
             Dim con As New OleDbConnection(strConTask)
             Try
                 con.Open()
-                Dim SQLstr As String
                 ' OLE DB parameters are positional. The 19 placeholders must match the order of
                 ' the array below. GetDateTime is not inserted.
-                SQLstr = "INSERT INTO [DataList] (ShopTitle,ShopType,ShopUrl,WangWang,mainAuction,provcity,totalsold,procnt,goodratePercent,Tel,OpenTime,shopRate1,shopRate2,shopRate3,userRateUrl,GetUrl,TaskName,uid,Address) VALUES (?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?)"
+                Dim SQLstr As String = "INSERT INTO [DataList] (ShopTitle,ShopType,ShopUrl,WangWang,mainAuction,provcity,totalsold,procnt,goodratePercent,Tel,OpenTime,shopRate1,shopRate2,shopRate3,userRateUrl,GetUrl,TaskName,uid,Address) VALUES (?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?)"
                 Dim cmd As New OleDbCommand(SQLstr, con)
                 For Each ParamValue As String In New String() {ShopTitle, ShopType, ShopUrl, WangWang, mainAuction, provcity, totalsold, procnt, goodratePercent, Tel, OpenTime, shopRate1, shopRate2, shopRate3, userRateUrl, GetUrl, TaskName, uid, Address}
                     cmd.Parameters.AddWithValue("?", If(ParamValue, ""))
                 Next
                 cmd.ExecuteNonQuery()
                 cmd.Dispose()
-                SQLstr = Nothing
                 con.Close()
                 con.Dispose()
                 Call AddItem1("状态", Now & " 保存到数据库 >> 成功!" & vbCrLf)
@@ -736,8 +710,7 @@ Public Class FrmGet
         On Error Resume Next
         Dim xmlDoc As New XmlDocument
         xmlDoc.Load(TaskFilePath)
-        Dim State As Integer
-        State = xmlDoc.SelectSingleNode("Task/TaskState").InnerText
+        Dim State As Integer = xmlDoc.SelectSingleNode("Task/TaskState").InnerText
         ' 1 means the task is still running. 0 or 2, set by an interruption or completion, stops
         ' both timers and the worker. Any other value leaves everything running.
         If State = 1 Then
@@ -748,7 +721,6 @@ Public Class FrmGet
             SoTrue = False
             t.Abort()
         End If
-        xmlDoc = Nothing
     End Sub
 
     Private Sub 关闭该任务_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles 关闭该任务.Click
@@ -769,8 +741,7 @@ Public Class FrmGet
             saveFileDialog1.FilterIndex = 0
             saveFileDialog1.RestoreDirectory = True
             saveFileDialog1.CreatePrompt = True
-            Dim myStream As Stream
-            myStream = saveFileDialog1.OpenFile()
+            Dim myStream As Stream = saveFileDialog1.OpenFile()
             ' Code page 0 selects the system default ANSI encoding, the same as Encoding.Default
             ' in the Excel export.
             Dim sw As New StreamWriter(myStream, System.Text.Encoding.GetEncoding(0))
@@ -813,8 +784,7 @@ Public Class FrmGet
             saveFileDialog1.FilterIndex = 0
             saveFileDialog1.RestoreDirectory = True
             saveFileDialog1.CreatePrompt = True
-            Dim myStream As Stream
-            myStream = saveFileDialog1.OpenFile()
+            Dim myStream As Stream = saveFileDialog1.OpenFile()
             ' The .xls file is tab-separated text in the system encoding, not a binary workbook.
             Dim sw As New StreamWriter(myStream, System.Text.Encoding.Default)
             Dim str As String = ""
@@ -851,10 +821,9 @@ Public Class FrmGet
         If DataGridView1.SelectedRows.Count = 0 Then Exit Sub
         If MessageBox.Show("确定删除选中的记录？" & vbCrLf & vbCrLf & "点""确定""将删除所有选中记录，点""取消""返回。", "警告！", MessageBoxButtons.OKCancel, MessageBoxIcon.Information) = DialogResult.Cancel Then Exit Sub
 
-        Dim i As Integer = DataGridView1.RowCount
         Dim I2 As Integer
         ' The loop runs backwards so that removing a row does not shift rows not yet visited.
-        For I2 = i - 1 To 0 Step -1
+        For I2 = DataGridView1.RowCount - 1 To 0 Step -1
             If DataGridView1.Rows(I2).Selected = True Then
                 ' The key is read before the row is removed.
                 Dim j As Object = DataGridView1.Rows(I2).Cells("ShopUrl").Value
@@ -867,13 +836,11 @@ Public Class FrmGet
         On Error Resume Next
         Dim con As New OleDbConnection(strConTask)
         con.Open()
-        Dim SQLstr As String
-        SQLstr = "Delete from [DataList] where ShopUrl=?"
+        Dim SQLstr As String = "Delete from [DataList] where ShopUrl=?"
         Dim cmd As New OleDbCommand(SQLstr, con)
         cmd.Parameters.AddWithValue("?", If(Str, ""))
         cmd.ExecuteNonQuery()
         cmd.Dispose()
-        SQLstr = Nothing
         con.Close()
         con.Dispose()
     End Sub

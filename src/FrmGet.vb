@@ -3,7 +3,7 @@ Imports System.Runtime.InteropServices
 Imports System.Windows.Forms
 Imports System.Xml
 Imports System.Data.OleDb
-Imports System.io
+Imports System.IO
 Imports System.Text
 Imports System.Data.SqlClient
 Imports System.Management
@@ -278,7 +278,7 @@ Public Class FrmGet
         DataGridView1.Columns.Add("procnt", "宝贝数量")
         DataGridView1.Columns.Add("goodratePercent", "好评率")
         DataGridView1.Columns.Add("Tel", "电话")
-        DataGridView1.Columns.Add("OpneTime", "开店时长")
+        DataGridView1.Columns.Add("OpenTime", "开店时长")
         DataGridView1.Columns.Add("shopRate1", "描述相符")
         DataGridView1.Columns.Add("shopRate2", "服务态度")
         DataGridView1.Columns.Add("shopRate3", "物流服务")
@@ -450,11 +450,11 @@ Public Class FrmGet
         End If
 
         ' The list URL takes a shop offset of 20 per page. Page 0 gives 0, and PageID 3 gives 60.
-        Dim s As Integer = PageID * 20
+        Dim Offset As Integer = PageID * 20
         Dim SearchURL As String = ""
 
         ' Without a {page} placeholder in the template, SearchURL stays empty.
-        If InStr(ListURL, "{page}") > 0 Then SearchURL = Replace(ListURL, "{page}", s)
+        If InStr(ListURL, "{page}") > 0 Then SearchURL = Replace(ListURL, "{page}", Offset)
         SearchURL = Replace(SearchURL, "amp;", "")
         Call AddItem1("状态", Now & " 开始采集列表页：" & SearchURL)
         Dim ExSum As New SumGetCls
@@ -542,9 +542,9 @@ Public Class FrmGet
                 End If
                 Dim Tel As String = ExSum.GetContent(response2, "<li>联系电话：", "</li>", 0)
                 Dim Address As String = ExSum.GetContent(response2, " <li>联系地址：", "</li>", 0)
-                Dim OpneTime As String = ExSum.GetContent(response2, "<span class=""open-time"">", "</span>", 0).Trim()
-                If OpneTime = "" Then
-                    OpneTime = ExSum.GetContent(response2, "<span class=""tm-shop-age-content"">", "</span>", 0).Trim()
+                Dim OpenTime As String = ExSum.GetContent(response2, "<span class=""open-time"">", "</span>", 0).Trim()
+                If OpenTime = "" Then
+                    OpenTime = ExSum.GetContent(response2, "<span class=""tm-shop-age-content"">", "</span>", 0).Trim()
                 End If
 
 
@@ -575,12 +575,12 @@ Public Class FrmGet
 
                 Dim GetDateTime As DateTime = Now()
                 Dim TaskName As String = XML_TaskName
-                Dim str As String = ShopTitle & "||" & ShopType & "||" & ShopUrl & "||" & WangWang & "||" & mainAuction & "||" & provcity & "||" & totalsold & "||" & procnt & "||" & goodratePercent & "||" & Tel & "||" & OpneTime & "||" & shopRate1 & "||" & shopRate2 & "||" & shopRate3 & "||" & userRateUrl & "||" & GetUrl & "||" & GetDateTime & "||" & TaskName & "||" & uid & "||" & Address
+                Dim str As String = ShopTitle & "||" & ShopType & "||" & ShopUrl & "||" & WangWang & "||" & mainAuction & "||" & provcity & "||" & totalsold & "||" & procnt & "||" & goodratePercent & "||" & Tel & "||" & OpenTime & "||" & shopRate1 & "||" & shopRate2 & "||" & shopRate3 & "||" & userRateUrl & "||" & GetUrl & "||" & GetDateTime & "||" & TaskName & "||" & uid & "||" & Address
                 ' Incremented before display, so the first row shown is numbered 1.
                 GetInfoNum += 1
                 Call AddItem1("显示", str)
                 Call AddItem1("状态", Now & " 采集会员联系资料 >> 成功!")
-                SaveToData(ShopTitle, ShopType, ShopUrl, WangWang, mainAuction, provcity, totalsold, procnt, goodratePercent, Tel, OpneTime, shopRate1, shopRate2, shopRate3, userRateUrl, GetUrl, GetDateTime, TaskName, uid, Address)
+                SaveToData(ShopTitle, ShopType, ShopUrl, WangWang, mainAuction, provcity, totalsold, procnt, goodratePercent, Tel, OpenTime, shopRate1, shopRate2, shopRate3, userRateUrl, GetUrl, GetDateTime, TaskName, uid, Address)
             Else
                 ReIDInt += 1
                 Call AddItem1("出错", "重复累计数：" & ReIDInt & ". 店铺名称：" & ShopTitle & "；店铺网址：" & ShopUrl & " 已经存在数据库中，不进行重复采集，存在于第 " & PageID & " 页，第 " & i & " 条，可复查列表页：" & SearchURL & vbCrLf)
@@ -821,24 +821,24 @@ Public Class FrmGet
         If DataGridView1.SelectedRows.Count = 0 Then Exit Sub
         If MessageBox.Show("确定删除选中的记录？" & vbCrLf & vbCrLf & "点""确定""将删除所有选中记录，点""取消""返回。", "警告！", MessageBoxButtons.OKCancel, MessageBoxIcon.Information) = DialogResult.Cancel Then Exit Sub
 
-        Dim I2 As Integer
+        Dim i As Integer
         ' The loop runs backwards so that removing a row does not shift rows not yet visited.
-        For I2 = DataGridView1.RowCount - 1 To 0 Step -1
-            If DataGridView1.Rows(I2).Selected = True Then
+        For i = DataGridView1.RowCount - 1 To 0 Step -1
+            If DataGridView1.Rows(i).Selected = True Then
                 ' The key is read before the row is removed.
-                Dim j As Object = DataGridView1.Rows(I2).Cells("ShopUrl").Value
-                DataGridView1.Rows.RemoveAt(I2)
-                DelData(j)
+                Dim ShopUrl As Object = DataGridView1.Rows(i).Cells("ShopUrl").Value
+                DataGridView1.Rows.RemoveAt(i)
+                DelData(ShopUrl)
             End If
-        Next I2
+        Next i
     End Sub
-    Private Sub DelData(ByVal Str As String)
+    Private Sub DelData(ByVal ShopUrl As String)
         On Error Resume Next
         Dim con As New OleDbConnection(strConTask)
         con.Open()
         Dim SQLstr As String = "Delete from [DataList] where ShopUrl=?"
         Dim cmd As New OleDbCommand(SQLstr, con)
-        cmd.Parameters.AddWithValue("?", If(Str, ""))
+        cmd.Parameters.AddWithValue("?", If(ShopUrl, ""))
         cmd.ExecuteNonQuery()
         cmd.Dispose()
         con.Close()
